@@ -64,6 +64,6 @@ Module ENC600
     Public Declare Function ENC6_GET_ENCODER Lib "enc600.dll" (ByVal cardNo As Byte, ByVal axis As Byte) As Integer
     Public Declare Sub ENC6_RESET_ENCODER Lib "enc600.dll" (ByVal cardNo As Byte, ByVal axis As Byte)
     Public Declare Function ENC6_GET_INDEX Lib "enc600.dll" (ByVal cardNo As Byte, ByVal axis As Byte) As Byte
-    Public Declare Sub ENC6_DO Lib "enc600.dll" (ByVal cardNo As Byte, ByVal axis As Byte)
+    Public Declare Sub ENC6_DO Lib "enc600.dll" (ByVal cardNo As Byte, ByVal state As Byte)
 
 End Module

@@ -23,7 +23,7 @@ B ENC6_REGISTRATION(B card, long long a) { at[card] = a; return card < 3 && find
 int ENC6_GET_ENCODER(B card, B axis) { return find(card, axis) ? count - zero[card][axis] : 0; }
 B ENC6_GET_INDEX(B card, B axis) { return find(card, axis) && mark; }
 void ENC6_RESET_ENCODER(B card, B axis) { zero[card][axis] = find(card, axis) ? count : 0; }
-void ENC6_DO(B card, B on) LOG("ENC6_DO %d %d\n", card, on)
+void ENC6_DO(B card, B state) LOG("ENC6_DO %d %d\n", card, state)
 void ENC6_CONFIG(MODES) LOG("ENC6_CONFIG" SEVEN)
 void ENC6_INIT_CARD(MODES) {
     LOG("ENC6_INIT_CARD" SEVEN)
